@@ -149,8 +149,8 @@ Public Class MainForm
             If name_buffer <> String.Empty Then
                 If Not ItemExist(name_buffer) Then
                     name_s = name_buffer
-                    Device_id = args.BluetoothAddress.ToString
                     Dim lvi As New ListViewItem(New String() {name_s})
+                    lvi.Tag = args.BluetoothAddress.ToString
                     If lvi.Text.StartsWith("MK-", StringComparison.Ordinal) Then
                         ListView1.Items.Add(lvi)
                     End If
@@ -478,6 +478,7 @@ Public Class MainForm
         AddHandler deviceWatcher.Stopped, AddressOf DeviceWatcher_Stopped
         AddHandler deviceWatcher.Updated, AddressOf DeviceWatcher_Updated
         AddHandler deviceWatcher.Removed, AddressOf DeviceWatcher_Removed
+        deviceWatcher.Start()
         ' Device_id holds the Bluetooth address as decimal text, as written by UInt64.ToString.
         bluetoothLEDevice = Await BluetoothLEDevice.FromBluetoothAddressAsync(Convert.ToUInt64(Device_id))
         ' Uncached makes the services and characteristics come from the device rather than the
@@ -515,8 +516,11 @@ Public Class MainForm
     Private Sub ListView1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListView1.SelectedIndexChanged
         ' The scanner is stopped first so no more targets are added while connecting.
         BLE_StopScanner()
+        lname = ListView1.SelectedItems(0).Text
+        Device_id = ListView1.SelectedItems(0).Tag
         BLE_Connection()
         ListView1.Visible = False
+        ListView2.Visible = True
 
     End Sub
 End Class
