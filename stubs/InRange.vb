@@ -38,7 +38,8 @@ Friend Module InRange
 
     ''' <summary>Each line "address payload" notifies that device's subscribed characteristics, until the input ends.</summary>
     Private Sub ReadNotifications(input As Object)
-        Dim line As String = CType(input, IO.TextReader).ReadLine()
+        Dim reader = CType(input, IO.TextReader)
+        Dim line As String = reader.ReadLine()
         While line IsNot Nothing
             Dim parts As String() = line.Split(New Char() {" "c}, 2)
             Dim address As ULong
@@ -50,7 +51,7 @@ Friend Module InRange
                     Next
                 End SyncLock
             End If
-            line = CType(input, IO.TextReader).ReadLine()
+            line = reader.ReadLine()
         End While
         SyncLock Subscribed
             Subscribed.Clear()

@@ -11,7 +11,6 @@ Imports Windows.Devices.Bluetooth.Advertisement
 ''' </summary>
 Friend Class Driver
     Friend ReadOnly Messages As New List(Of String)
-    Private ReadOnly Answered As New List(Of Form)
     Private ReadOnly Steps As Queue(Of Func(Of Boolean))
     Private ReadOnly Seen As New HashSet(Of Form)
 
@@ -20,13 +19,12 @@ Friend Class Driver
     ''' used one, so all runs share one UI thread.
     ''' </summary>
     Private Shared ReadOnly Work As New BlockingCollection(Of Action)
-    Private Shared ReadOnly UiThread As Thread = StartUiThread()
 
     Private Sub New(steps As Func(Of Boolean)())
         Me.Steps = New Queue(Of Func(Of Boolean))(steps)
     End Sub
 
-    Private Shared Function StartUiThread() As Thread
+    Shared Sub New()
         Dim ui As New Thread(Sub()
                                  For Each item In Work.GetConsumingEnumerable()
                                      item()
@@ -34,8 +32,7 @@ Friend Class Driver
                              End Sub) With {.IsBackground = True}
         ui.SetApartmentState(ApartmentState.STA)
         ui.Start()
-        Return ui
-    End Function
+    End Sub
 
     ''' <summary>Starts MKShot at its entry point, with these devices in range and this standard input.</summary>
     Friend Shared Function RunProgram(devices As String, input As String, ParamArray steps As Func(Of Boolean)()) As Driver
@@ -74,13 +71,12 @@ Friend Class Driver
     Private Sub Tick(sender As Object, e As EventArgs)
         Dim forms(Application.OpenForms.Count - 1) As Form
         CType(Application.OpenForms, ICollection).CopyTo(forms, 0)
-        Seen.UnionWith(forms)
         ' A box closed while a box over it is open stays up, so each one is closed again until it goes.
         Dim boxes = forms.Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-        For Each box In boxes.Where(Function(f) Not Answered.Contains(f))
-            Answered.Add(box)
+        For Each box In boxes.Where(Function(f) Not Seen.Contains(f))
             Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
         Next
+        Seen.UnionWith(forms)
         If boxes.Count > 0 Then
             boxes.Last().Close()
             Return
