@@ -481,6 +481,11 @@ Public Class MainForm
         deviceWatcher.Start()
         ' Device_id holds the Bluetooth address as decimal text, as written by UInt64.ToString.
         bluetoothLEDevice = Await BluetoothLEDevice.FromBluetoothAddressAsync(Convert.ToUInt64(Device_id))
+        ' A target that cannot be reached or has left range gives Nothing here.
+        If bluetoothLEDevice Is Nothing Then
+            MsgBox("Not connected...Target out of range :" & lname, MsgBoxStyle.OkOnly, "System information")
+            Exit Sub
+        End If
         ' Uncached makes the services and characteristics come from the device rather than the
         ' system cache.
         Result = Await bluetoothLEDevice.GetGattServicesAsync(BluetoothCacheMode.Uncached)

@@ -53,6 +53,22 @@ Public Class TargetTests
     End Sub
 
     <Fact>
+    Public Sub PickingATargetThatLeftRangeSaysSo()
+        Dim since As Stopwatch = Nothing
+        Dim run = Driver.RunProgram(InRange, "", AddressOf Driver.ClickOK,
+                                    Function()
+                                        Dim main = Driver.Shown(Of MainForm)()
+                                        If main Is Nothing OrElse main.ListView1.Items.Count < 2 Then Return False
+                                        Environment.SetEnvironmentVariable("BLE_DEVICES", "1001=MK-01")
+                                        main.BeginInvoke(New Action(Sub() main.ListView1.Items(1).Selected = True))
+                                        since = Stopwatch.StartNew()
+                                        Return True
+                                    End Function,
+                                    Function() since.ElapsedMilliseconds > 1000)
+        Assert.Equal({"Not connected...Target out of range :MK-02"}, run.Messages)
+    End Sub
+
+    <Fact>
     Public Sub EachNotificationAddsAShotRow()
         Dim main As MainForm = Nothing
         Connect("1002 [A]1200#" & vbLf & "1002 [B]2500#", 2, main)
