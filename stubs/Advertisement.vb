@@ -1,5 +1,5 @@
 ' Stand-in for the Windows Bluetooth LE API and the devices in range: the watcher hears the
-' devices that BLE_DEVICES names (see InRange.vb).
+' devices that BLE_DEVICES names (see InRange.vb), on a worker thread as the Windows API does.
 Namespace Windows.Devices.Bluetooth.Advertisement
     Public Enum BluetoothLEScanningMode
         Passive = 0
@@ -23,13 +23,11 @@ Namespace Windows.Devices.Bluetooth.Advertisement
     ''' <summary>Once started, hears every device in range, and again every SamplingInterval, until stopped.</summary>
     Public Class BluetoothLEAdvertisementWatcher
         Private Timer As Timer
-        Private Context As SynchronizationContext
         Public Property ScanningMode As BluetoothLEScanningMode
         Public Property SignalStrengthFilter As New BluetoothSignalStrengthFilter
         Public Event Received(sender As BluetoothLEAdvertisementWatcher, args As BluetoothLEAdvertisementReceivedEventArgs)
 
         Public Sub Start()
-            Context = SynchronizationContext.Current
             Timer = New Timer(AddressOf Advertise, Nothing, 0, CInt(SignalStrengthFilter.SamplingInterval.TotalMilliseconds))
         End Sub
 
@@ -43,7 +41,7 @@ Namespace Windows.Devices.Bluetooth.Advertisement
                 Dim args As New BluetoothLEAdvertisementReceivedEventArgs With {
                     .Advertisement = New BluetoothLEAdvertisement With {.LocalName = device.Value},
                     .BluetoothAddress = device.Key}
-                InRange.Raise(Context, Sub() If Timer IsNot Nothing Then RaiseEvent Received(Me, args))
+                If Timer IsNot Nothing Then RaiseEvent Received(Me, args)
             Next
         End Sub
     End Class

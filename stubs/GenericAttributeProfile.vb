@@ -1,5 +1,5 @@
 ' Stand-in for the Windows Bluetooth LE API and the devices in range: notifications come from the
-' lines of standard input (see InRange.vb).
+' lines of standard input (see InRange.vb), on the thread that reads them.
 Namespace Windows.Devices.Bluetooth.GenericAttributeProfile
     <Flags>
     Public Enum GattCharacteristicProperties As UInteger
@@ -45,7 +45,6 @@ Namespace Windows.Devices.Bluetooth.GenericAttributeProfile
 
     Public Class GattCharacteristic
         Friend ReadOnly Address As ULong
-        Private Context As SynchronizationContext
         Public ReadOnly Property CharacteristicProperties As GattCharacteristicProperties
         Public ReadOnly Property Uuid As Guid = Guid.NewGuid()
         Public Event ValueChanged(sender As GattCharacteristic, args As GattValueChangedEventArgs)
@@ -57,15 +56,12 @@ Namespace Windows.Devices.Bluetooth.GenericAttributeProfile
 
         ''' <summary>Writing Notify subscribes this characteristic to its device's lines of standard input.</summary>
         Public Function WriteClientCharacteristicConfigurationDescriptorAsync(value As GattClientCharacteristicConfigurationDescriptorValue) As Task(Of GattCommunicationStatus)
-            If value = GattClientCharacteristicConfigurationDescriptorValue.Notify Then
-                Context = SynchronizationContext.Current
-                InRange.Subscribe(Me)
-            End If
+            If value = GattClientCharacteristicConfigurationDescriptorValue.Notify Then InRange.Subscribe(Me)
             Return Task.FromResult(GattCommunicationStatus.Success)
         End Function
 
         Friend Sub Notify(payload As Byte())
-            InRange.Raise(Context, Sub() RaiseEvent ValueChanged(Me, New GattValueChangedEventArgs With {.CharacteristicValue = payload}))
+            RaiseEvent ValueChanged(Me, New GattValueChangedEventArgs With {.CharacteristicValue = payload})
         End Sub
     End Class
 End Namespace

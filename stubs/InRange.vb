@@ -25,13 +25,17 @@ Friend Module InRange
         End If
     End Sub
 
-    ''' <summary>Adds a characteristic to those that standard input notifies, and starts reading it.</summary>
+    ''' <summary>
+    ''' Adds a characteristic to those that standard input notifies, and starts reading it once the
+    ''' caller's current work is done, as a device notifies only after the subscribing write completes.
+    ''' </summary>
     Friend Sub Subscribe(characteristic As Windows.Devices.Bluetooth.GenericAttributeProfile.GattCharacteristic)
         SyncLock Subscribed
             Subscribed.Add(characteristic)
             If Reader Is Nothing OrElse Not Reader.IsAlive Then
-                Reader = New Thread(AddressOf ReadNotifications) With {.IsBackground = True}
-                Reader.Start(Console.In)
+                Dim started As New Thread(AddressOf ReadNotifications) With {.IsBackground = True}
+                Reader = started
+                Raise(SynchronizationContext.Current, Sub() started.Start(Console.In))
             End If
         End SyncLock
     End Sub

@@ -13,6 +13,7 @@ Friend Class Driver
     Friend ReadOnly Messages As New List(Of String)
     Private ReadOnly Steps As Queue(Of Func(Of Boolean))
     Private ReadOnly Seen As New HashSet(Of Form)
+    Private Ending As Boolean
 
     ''' <summary>
     ''' Mono's Windows Forms posts the work of every synchronization context to the first thread that
@@ -81,7 +82,14 @@ Friend Class Driver
             boxes.Last().Close()
             Return
         End If
-        If Steps.Count = 0 Then
+        If Steps.Count = 0 AndAlso Not Ending Then
+            ' The scan stops a tick before the end, so that advertisements already raised on a worker
+            ' thread reach this run and not the next.
+            For Each main In Seen.OfType(Of MainForm)().Where(Function(m) Watcher(m) IsNot Nothing)
+                Watcher(main).Stop()
+            Next
+            Ending = True
+        ElseIf Steps.Count = 0 Then
             Application.Exit()
         ElseIf Steps.Peek()() Then
             Steps.Dequeue()

@@ -82,9 +82,9 @@ Public Class TargetTests
     <Fact>
     Public Sub ShotRowsFollowTheZoneAndTimeRules()
         Dim main As MainForm = Nothing
-        Dim input = String.Join(vbLf, {"1002 [A]1000#", "1002 [B]0#", "1002 [5]1000#", "1002 [0]2000#", "1002 [A]3000#", "1002 [A]2500#", "1002", "1002 [A]2700"})
+        Dim input = String.Join(vbLf, {"1002 [A]1000#", "1002 [B]0#", "1002 [5]1000#", "1002 [0]2000#", "1002 [A]3000#", "1002", "1002 [A]2700", "1002 [A]2500#"})
         Dim run = Connect(input, 5, main)
-        Assert.Equal({"2: TOP RIGHT|2|00.00|00.00", "0: CENTER|3|01.00|01.00", "5: 50sec|5|01.00|02.00", "1: TOP LEFT|7|01.00|03.00", "1: TOP LEFT|8|00.00|02.50"},
+        Assert.Equal({"2: TOP RIGHT|2|00.00|00.00", "0: CENTER|3|01.00|01.00", "5: 50sec|5|01.00|02.00", "1: TOP LEFT|7|01.00|03.00", "1: TOP LEFT|10|00.00|02.50"},
                      main.ListView2.Items.Cast(Of ListViewItem).Select(AddressOf Row))
         Assert.Equal(2, run.Messages.Count)
         Assert.StartsWith("Length cannot be less than zero.", run.Messages(1))
