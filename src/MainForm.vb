@@ -103,8 +103,9 @@ Public Class MainForm
         PictureBox1.Visible = False
         ' Scanning starts only after this dialog is closed.
         Form1.ShowDialog()
-        ' The advertisement and notification handlers update controls from outside the UI thread.
-        ' This setting turns off the check that would otherwise raise an exception there.
+        ' The advertisement and notification handlers are raised outside the UI thread and pass
+        ' themselves to it with Invoke, so this setting, which turns off the cross-thread check, is
+        ' not relied on.
         Control.CheckForIllegalCrossThreadCalls = False
         BLE_StartScanner()
     End Sub
@@ -142,6 +143,10 @@ Public Class MainForm
     End Sub
 
     Private Sub OnAdcertisementReceived(sender As BluetoothLEAdvertisementWatcher, args As BluetoothLEAdvertisementReceivedEventArgs)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of BluetoothLEAdvertisementWatcher, BluetoothLEAdvertisementReceivedEventArgs)(AddressOf OnAdcertisementReceived), sender, args)
+            Exit Sub
+        End If
         name_buffer = args.Advertisement.LocalName
         Try
             ' Packets without a local name are ignored. Names already listed are not added again,
@@ -173,6 +178,10 @@ Public Class MainForm
     End Sub
 
     Private Sub Characteristic_ValueChanged(sender As GattCharacteristic, args As GattValueChangedEventArgs)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of GattCharacteristic, GattValueChangedEventArgs)(AddressOf Characteristic_ValueChanged), sender, args)
+            Exit Sub
+        End If
         Dim kezd As Integer = 1
         ' sno rises by one per notification. The "0" and "5" branches add one more after their row
         ' is built.
