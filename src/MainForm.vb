@@ -410,6 +410,7 @@ Public Class MainForm
                     shape.DrawEllipse(Pen3, rect)
                     shape.FillEllipse(Brushes.White, rect)
                 End If
+                drw.Dispose() : shape.Dispose() : Pen1.Dispose() : Pen2.Dispose() : Pen3.Dispose()
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
