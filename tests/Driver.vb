@@ -55,9 +55,7 @@ Friend Class Driver
                          timer.Dispose()
                          ' The end of the program's process would stop its scan and drop its forms;
                          ' a hidden dialog would otherwise come back in the next run.
-                         For Each main In driver.Seen.OfType(Of MainForm)()
-                             Watcher(main).Stop()
-                         Next
+                         driver.StopScans()
                          For Each form In driver.Seen
                              form.Dispose()
                          Next
@@ -82,18 +80,22 @@ Friend Class Driver
             boxes.Last().Close()
             Return
         End If
-        If Steps.Count = 0 AndAlso Not Ending Then
+        If Steps.Count > 0 Then
+            If Steps.Peek()() Then Steps.Dequeue()
+        ElseIf Not Ending Then
             ' The scan stops a tick before the end, so that advertisements already raised on a worker
             ' thread reach this run and not the next.
-            For Each main In Seen.OfType(Of MainForm)().Where(Function(m) Watcher(m) IsNot Nothing)
-                Watcher(main).Stop()
-            Next
+            StopScans()
             Ending = True
-        ElseIf Steps.Count = 0 Then
+        Else
             Application.Exit()
-        ElseIf Steps.Peek()() Then
-            Steps.Dequeue()
         End If
+    End Sub
+
+    Private Sub StopScans()
+        For Each main In Seen.OfType(Of MainForm)().Where(Function(m) Watcher(m) IsNot Nothing)
+            Watcher(main).Stop()
+        Next
     End Sub
 
     ''' <summary>The main window's advertisement watcher.</summary>
