@@ -131,7 +131,7 @@ Public Class MainForm
             ' Active scanning also requests scan responses, which can carry the local name read in
             ' the handler.
             watcher.ScanningMode = BluetoothLEScanningMode.Active
-            AddHandler watcher.Received, AddressOf OnAdcertisementReceived
+            AddHandler watcher.Received, AddressOf OnAdvertisementReceived
             ' Received is raised for a device at most every 500 ms. A device is treated as gone
             ' after 1 s without packets.
             watcher.SignalStrengthFilter.OutOfRangeTimeout = TimeSpan.FromMilliseconds(1000)
@@ -142,9 +142,9 @@ Public Class MainForm
         End Try
     End Sub
 
-    Private Sub OnAdcertisementReceived(sender As BluetoothLEAdvertisementWatcher, args As BluetoothLEAdvertisementReceivedEventArgs)
+    Private Sub OnAdvertisementReceived(sender As BluetoothLEAdvertisementWatcher, args As BluetoothLEAdvertisementReceivedEventArgs)
         If Me.InvokeRequired Then
-            Me.Invoke(New Action(Of BluetoothLEAdvertisementWatcher, BluetoothLEAdvertisementReceivedEventArgs)(AddressOf OnAdcertisementReceived), sender, args)
+            Me.Invoke(New Action(Of BluetoothLEAdvertisementWatcher, BluetoothLEAdvertisementReceivedEventArgs)(AddressOf OnAdvertisementReceived), sender, args)
             Exit Sub
         End If
         name_buffer = args.Advertisement.LocalName
@@ -171,7 +171,7 @@ Public Class MainForm
             ' list.
             watcher.Stop()
             watcher.ScanningMode = BluetoothLEScanningMode.Passive
-            RemoveHandler watcher.Received, AddressOf OnAdcertisementReceived
+            RemoveHandler watcher.Received, AddressOf OnAdvertisementReceived
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
