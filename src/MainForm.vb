@@ -18,7 +18,7 @@ Public Class MainForm
     Public UUIDString As New List(Of String)
     Public sno As Integer = 0
     Public Property Result As GattDeviceServicesResult
-    Public MWSVer, MWSHor As Integer
+    Public FormWidth, FormHeight As Integer
     Dim name_buffer As String = ""
     Dim name_s As String = ""
     Dim Device_id As String = ""
@@ -48,23 +48,22 @@ Public Class MainForm
         Me.Left = (Screen.PrimaryScreen.Bounds.Width - Me.Width) \ 2
         Me.Top = (Screen.PrimaryScreen.Bounds.Height - Me.Height) \ 2
         Me.FormBorderStyle = FormBorderStyle.FixedToolWindow
-        ' MWSVer receives the width and MWSHor the height; the layout below uses them that way.
-        MWSVer = Me.Size.Width
-        MWSHor = Me.Size.Height
+        FormWidth = Me.Size.Width
+        FormHeight = Me.Size.Height
         PictureBox1.SizeMode = PictureBoxSizeMode.StretchImage
         ' With a height of 450, this gives 200 x 350.
-        PictureBox1.Size = New System.Drawing.Size(((MWSHor - 150) / 3) * 2, MWSHor - 100)
+        PictureBox1.Size = New System.Drawing.Size(((FormHeight - 150) / 3) * 2, FormHeight - 100)
         PictureBox1.BorderStyle = BorderStyle.FixedSingle
         PictureBox1.Top = 50
         PictureBox1.Left = 50
         ListBox1.Top = 50
-        ListBox1.Left = MWSVer - 350
-        ListBox1.Size = New System.Drawing.Size(300, MWSHor - 120)
+        ListBox1.Left = FormWidth - 350
+        ListBox1.Size = New System.Drawing.Size(300, FormHeight - 120)
         ListView2.Alignment = ListViewAlignment.Top
         ListView1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         ' With 335 x 450, the list is placed at Left 105, Top 100.
-        ListView1.Top = (MWSHor - 250) / 2
-        ListView1.Left = (MWSVer - 125) / 2
+        ListView1.Top = (FormHeight - 250) / 2
+        ListView1.Left = (FormWidth - 125) / 2
         ListView1.Size = New System.Drawing.Size(110, 150)
         ListView1.MaximumSize = New System.Drawing.Size(120, 150)
         ListView1.GridLines = False
