@@ -22,28 +22,28 @@ Partial Class Form1
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.TargetList = New System.Windows.Forms.ListView()
+        Me.LanguageList = New System.Windows.Forms.ListView()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
-        'TargetList
+        'LanguageList
         '
-        Me.TargetList.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.LanguageList.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.TargetList.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.8!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(162, Byte))
-        Me.TargetList.ForeColor = System.Drawing.Color.Red
-        Me.TargetList.FullRowSelect = True
-        Me.TargetList.GridLines = True
-        Me.TargetList.HideSelection = False
-        Me.TargetList.Location = New System.Drawing.Point(9, 9)
-        Me.TargetList.Margin = New System.Windows.Forms.Padding(2)
-        Me.TargetList.MultiSelect = False
-        Me.TargetList.Name = "TargetList"
-        Me.TargetList.Size = New System.Drawing.Size(149, 192)
-        Me.TargetList.TabIndex = 5
-        Me.TargetList.UseCompatibleStateImageBehavior = False
-        Me.TargetList.View = System.Windows.Forms.View.Details
+        Me.LanguageList.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.8!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(162, Byte))
+        Me.LanguageList.ForeColor = System.Drawing.Color.Red
+        Me.LanguageList.FullRowSelect = True
+        Me.LanguageList.GridLines = True
+        Me.LanguageList.HideSelection = False
+        Me.LanguageList.Location = New System.Drawing.Point(9, 9)
+        Me.LanguageList.Margin = New System.Windows.Forms.Padding(2)
+        Me.LanguageList.MultiSelect = False
+        Me.LanguageList.Name = "LanguageList"
+        Me.LanguageList.Size = New System.Drawing.Size(149, 192)
+        Me.LanguageList.TabIndex = 5
+        Me.LanguageList.UseCompatibleStateImageBehavior = False
+        Me.LanguageList.View = System.Windows.Forms.View.Details
         '
         'Button1
         '
@@ -72,14 +72,14 @@ Partial Class Form1
         Me.ClientSize = New System.Drawing.Size(166, 234)
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.Button1)
-        Me.Controls.Add(Me.TargetList)
+        Me.Controls.Add(Me.LanguageList)
         Me.Margin = New System.Windows.Forms.Padding(2)
         Me.Name = "Form1"
         Me.Text = "MK-ShotingSystem (2023)"
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents TargetList As ListView
+    Friend WithEvents LanguageList As ListView
     Friend WithEvents Button1 As Button
     Friend WithEvents Button2 As Button
 End Class

@@ -8,19 +8,19 @@ Public Class Form1
         Left = (Screen.PrimaryScreen.Bounds.Width - Width) \ 2 ' Form Ortalanir
         Top = (Screen.PrimaryScreen.Bounds.Height - Height) \ 2
         ' Dile göre Argümentleri Listele
-        TargetList.GridLines = False ' Grid Lines Format Kaldirildi
+        LanguageList.GridLines = False ' Grid Lines Format Kaldirildi
         ' With scrolling off, any language that doesn't fit in the list height cannot be reached.
-        TargetList.Scrollable = False ' Scrollable Özelligi Engellendi
-        TargetList.Alignment = ListViewAlignment.Top ' Sadece Tek Sira Duzeni Saglanir
+        LanguageList.Scrollable = False ' Scrollable Özelligi Engellendi
+        LanguageList.Alignment = ListViewAlignment.Top ' Sadece Tek Sira Duzeni Saglanir
         ' This replaces the designer's font and colours.
-        TargetList.Font = New System.Drawing.Font(New Drawing.FontFamily("Arial"), 18, FontStyle.Regular) ' Font Ayarlandi
-        TargetList.BackColor = Drawing.Color.LightBlue ' Arkaplan Renk Ayarlandi
-        TargetList.ForeColor = Drawing.Color.Coral ' Ön Plan Renk Ayarlandi
-        TargetList.Columns.Add("LANGUAGE", 150) ' Kolon Konumu ve Uzunluk Bilgileri Eklendi
-        TargetList.Items.Add("English")
-        TargetList.Items.Add("Türkçe")
-        TargetList.Items.Add("Русский")
-        TargetList.Items.Add("عربي")
+        LanguageList.Font = New System.Drawing.Font(New Drawing.FontFamily("Arial"), 18, FontStyle.Regular) ' Font Ayarlandi
+        LanguageList.BackColor = Drawing.Color.LightBlue ' Arkaplan Renk Ayarlandi
+        LanguageList.ForeColor = Drawing.Color.Coral ' Ön Plan Renk Ayarlandi
+        LanguageList.Columns.Add("LANGUAGE", 150) ' Kolon Konumu ve Uzunluk Bilgileri Eklendi
+        LanguageList.Items.Add("English")
+        LanguageList.Items.Add("Türkçe")
+        LanguageList.Items.Add("Русский")
+        LanguageList.Items.Add("عربي")
     End Sub
 
     ''' <summary>

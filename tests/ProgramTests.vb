@@ -9,7 +9,7 @@ Public Class ProgramTests
         Driver.RunProgram("", "", Function()
                                       Dim dialog = Driver.Shown(Of Form1)()
                                       If dialog Is Nothing Then Return False
-                                      languages = dialog.TargetList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                                      languages = dialog.LanguageList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
                                       Return True
                                   End Function)
         Assert.Equal({"English", "Türkçe", "Русский", "عربي"}, languages)
