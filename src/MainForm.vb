@@ -218,18 +218,18 @@ Public Class MainForm
                 t_time = TxValue.Substring(TxValue.IndexOf("]") + 1, TxValue.IndexOf("#") - TxValue.IndexOf("]") - 1)
                 ' Converting to Decimal and then Int32 rounds to a whole count before dividing by
                 ' 1000. For example, 5250 becomes "05.25".
-                t_time = Format(Convert.ToInt32(Convert.ToDecimal(t_time)) / 1000, "00.00").ToString
-                s_time = Format(Convert.ToDecimal(t_time) - Convert.ToDecimal(s_time), "00.00").ToString
+                t_time = Format(Convert.ToInt32(Convert.ToDecimal(t_time)) / 1000, "00.00")
+                s_time = Format(Convert.ToDecimal(t_time) - Convert.ToDecimal(s_time), "00.00")
                 ' A time lower than the previous one, as when the target restarts its count, would
                 ' give a negative interval; it is shown as 00.00.
-                If (s_time) < 0 Then
-                    s_time = Format(0, "00.00").ToString
+                If s_time < 0 Then
+                    s_time = Format(0, "00.00")
                 End If
                 s_now = DateTime.Now.ToString(format:="dd/MM/yyyy-HH:mm:ss.ff")
                 ' A zero elapsed time starts a new series. It clears the list, restores the list's
                 ' starting position and size, and sets kezd to 0 so the Case Else branch below
                 ' paints all five indicators red.
-                If Convert.ToDecimal(t_time) = 0 And Convert.ToDecimal(t_time) = 0 Then
+                If Convert.ToDecimal(t_time) = 0 Then
                     ListView2.Items.Clear()
                     ListView2.Top = 280
                     ListView2.Left = 10
@@ -386,7 +386,6 @@ Public Class MainForm
                             rect.X = 250
                             shape.DrawEllipse(Pen2, rect)
                             shape.FillEllipse(Brushes.Red, rect)
-                        Else
                         End If
                 End Select
                 ' After a "5" or "0", the handler waits two seconds before painting all five
@@ -512,7 +511,6 @@ Public Class MainForm
                         ' message is shown once for each subscribed characteristic.
                         Dim status As GattCommunicationStatus = Await characteristic.WriteClientCharacteristicConfigurationDescriptorAsync(GattClientCharacteristicConfigurationDescriptorValue.Notify)
                         AddHandler characteristic.ValueChanged, AddressOf Characteristic_ValueChanged
-                        Dim cuid As String = characteristic.Uuid.ToString
                         LA1.Visible = False : LA2.Visible = False : LA3.Visible = False : LA4.Visible = False : Hit0.Visible = False
                         LA1.Text = "" : LA2.Text = "" : LA3.Text = "" : LA4.Text = "" : Hit0.Text = ""
                         Me.Text = "MK Target System (2023) / " & device.Name
@@ -520,8 +518,6 @@ Public Class MainForm
                     Catch ex As Exception
                         MessageBox.Show(ex.Message)
                     End Try
-                Else
-
                 End If
             Next
         Next
